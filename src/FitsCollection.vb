@@ -63,6 +63,6 @@ Public Class FitsCollection(Of T)
     End Property
 
     Public Function ContainsKey(ByVal psKey As String) As Boolean
-        Return _dict.ContainsKey(psKey)
+        Return _dict.ContainsKey(psKey.ToLower())
     End Function
 End Class

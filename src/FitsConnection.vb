@@ -1,0 +1,65 @@
+Public Enum DBType
+    Postgres
+    SQLServer
+End Enum
+
+''' <summary>
+''' One open database. New does not throw: IsOpen tells whether the database could be reached.
+''' Execute runs any statement, reads all of its rows, and raises an error when it is refused.
+''' </summary>
+Public Class FitsConnection
+    Private mConn As Npgsql.NpgsqlConnection
+    Public Dscp As DBType = DBType.Postgres
+    ' The statement that Execute("", ...) runs.
+    Public SQL As String = ""
+
+    Public Sub New(ByVal psConnect As String)
+        Try
+            mConn = New Npgsql.NpgsqlConnection(psConnect)
+            mConn.Open()
+        Catch ex As Exception
+            WriteLog("FitsConnection:" & ex.Message)
+        End Try
+    End Sub
+
+    Public ReadOnly Property IsOpen() As Boolean
+        Get
+            Return mConn IsNot Nothing AndAlso mConn.State = ConnectionState.Open
+        End Get
+    End Property
+
+    ''' <summary>Runs psSQL, or SQL when psSQL is empty; paValues are bound to @p0, @p1, ...</summary>
+    Public Function Execute(ByVal psSQL As String, ByVal piOption As Integer, ByVal ParamArray paValues() As Object) As FitsRS
+        If psSQL = "" Then psSQL = SQL
+        If Not IsOpen Then Throw New CommException("Database not connected")
+        Using lCmd As New Npgsql.NpgsqlCommand(psSQL, mConn)
+            For lInx As Integer = 0 To UBound(paValues)
+                lCmd.Parameters.AddWithValue("p" & lInx, If(paValues(lInx), DBNull.Value))
+            Next
+            Using lRdr As IDataReader = lCmd.ExecuteReader()
+                Return New FitsRS(lRdr)
+            End Using
+        End Using
+    End Function
+
+    ' A date or time literal; the text must read as a date.
+    Public Function QuotDate(ByVal psDate As String) As String
+        QuotDate = "'" & FormatFS(CDate(psDate), "yyyy-MM-dd HH:mm:ss") & "'"
+    End Function
+
+    Public Function TableExists(ByVal psTable As String) As Boolean
+        vSQL = "select table_name from information_schema.tables where table_schema = current_schema() and table_name = lower(@p0)"
+        TableExists = Not Execute(vSQL, 0, psTable).EOF
+    End Function
+
+    ' Stores a parameter in the database's sysparam table.
+    Public Sub SetParamValue(ByVal psName As String, ByVal psValue As String)
+        vSQL = "insert into sysparam (paramname, paramvalue) values (@p0, @p1)"
+        vSQL = vSQL & " on conflict (paramname) do update set paramvalue = excluded.paramvalue"
+        Execute(vSQL, 0, psName, psValue)
+    End Sub
+
+    Public Sub Close()
+        If mConn IsNot Nothing Then mConn.Close()
+    End Sub
+End Class

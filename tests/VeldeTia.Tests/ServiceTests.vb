@@ -58,7 +58,8 @@ Public Class ServiceTests
         Assert.Equal("A1,A2", Values(Store, "select checkno as v from orderh order by checkno"))
         Assert.Equal("A1:1,A1:2,A2:1,A2:2", Values(Store, "select refcheckno || ':' || listno as v from orderi order by 1"))
         Assert.Equal("IA1,IA2", Values(Store, "select invno as v from invoice order by invno"))
-        Assert.Equal("1:IA1,2:IA2", Values(Store, "select rno || ':' || invno as v from inve order by rno"))
+        Assert.Equal("IA1,IA2", Values(Store, "select invno as v from inve order by invno"))
+        Assert.Equal("1,2", Values(Store, "select rno as v from inve order by rno"))
     End Sub
 
     <Fact>

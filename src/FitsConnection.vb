@@ -48,15 +48,14 @@ Public Class FitsConnection
     End Function
 
     Public Function TableExists(ByVal psTable As String) As Boolean
-        vSQL = "select table_name from information_schema.tables where table_schema = current_schema() and table_name = lower(@p0)"
-        TableExists = Not Execute(vSQL, 0, psTable).EOF
+        TableExists = Not Execute("select table_name from information_schema.tables where table_schema = current_schema() and table_name = lower(@p0)", 0, psTable).EOF
     End Function
 
     ' Stores a parameter in the database's sysparam table.
     Public Sub SetParamValue(ByVal psName As String, ByVal psValue As String)
-        vSQL = "insert into sysparam (paramname, paramvalue) values (@p0, @p1)"
-        vSQL = vSQL & " on conflict (paramname) do update set paramvalue = excluded.paramvalue"
-        Execute(vSQL, 0, psName, psValue)
+        Dim lsSQL As String = "insert into sysparam (paramname, paramvalue) values (@p0, @p1)"
+        lsSQL = lsSQL & " on conflict (paramname) do update set paramvalue = excluded.paramvalue"
+        Execute(lsSQL, 0, psName, psValue)
     End Sub
 
     Public Sub Close()

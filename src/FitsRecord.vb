@@ -31,9 +31,9 @@ Public MustInherit Class FitsRecord
 
     Public Sub AddNew(ByVal pFC As FitsConnection)
         Dim lKeys As List(Of String) = mValues.Keys.ToList()
-        vSQL = "insert into " & msTable & " (" & String.Join(",", lKeys) & ")"
-        vSQL = vSQL & " values (" & String.Join(",", lKeys.Select(Function(k, i) "@p" & i)) & ")"
-        pFC.Execute(vSQL, 0, lKeys.Select(Function(k) mValues(k)).ToArray())
+        Dim lsSQL As String = "insert into " & msTable & " (" & String.Join(",", lKeys) & ")"
+        lsSQL = lsSQL & " values (" & String.Join(",", lKeys.Select(Function(k, i) "@p" & i)) & ")"
+        pFC.Execute(lsSQL, 0, lKeys.Select(Function(k) mValues(k)).ToArray())
     End Sub
 End Class
 

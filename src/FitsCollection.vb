@@ -25,6 +25,8 @@ Public Class FitsCollection(Of T)
             psKey = psKey.ToLower()
             If _dict.ContainsKey(psKey) Then
                 _dict(psKey) = value
+                ' No item is ever removed, so Keys keeps the order of _list.
+                _list(_dict.Keys.ToList().IndexOf(psKey)) = value
             Else
                 AddItem(psKey, value)
             End If

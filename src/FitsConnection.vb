@@ -28,13 +28,17 @@ Public Class FitsConnection
         End Get
     End Property
 
-    ''' <summary>Runs psSQL, or SQL when psSQL is empty; paValues are bound to @p0, @p1, ... (every caller passes 0 as piOption)</summary>
+    ''' <summary>
+    ''' Runs psSQL, or SQL when psSQL is empty; paValues are bound to @p0, @p1, ..., and text takes the
+    ''' type of the column that it goes to (every caller passes 0 as piOption).
+    ''' </summary>
     Public Function Execute(ByVal psSQL As String, ByVal piOption As Integer, ByVal ParamArray paValues() As Object) As FitsRS
         If psSQL = "" Then psSQL = SQL
         If Not IsOpen Then Throw New CommException("資料庫無法連線")
         Using lCmd As New Npgsql.NpgsqlCommand(psSQL, mConn)
             For lInx As Integer = 0 To UBound(paValues)
-                lCmd.Parameters.AddWithValue("p" & lInx, If(paValues(lInx), DBNull.Value))
+                Dim lPar As Npgsql.NpgsqlParameter = lCmd.Parameters.AddWithValue("p" & lInx, If(paValues(lInx), DBNull.Value))
+                If TypeOf paValues(lInx) Is String Then lPar.NpgsqlDbType = NpgsqlTypes.NpgsqlDbType.Unknown
             Next
             Using lRdr As IDataReader = lCmd.ExecuteReader()
                 Return New FitsRS(lRdr)

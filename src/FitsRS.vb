@@ -48,7 +48,8 @@ Public Class FitsRS
 
     ''' <summary>
     ''' Writes the line "TABLECSV" + psSep + psTable, the field names when pbFieldNames, then a line a
-    ''' row: text and dates wrapped in #, an empty field for NULL, numbers as they are.
+    ''' row: text and dates wrapped in # (a # in the text doubled), an empty field for NULL, numbers as
+    ''' they are.
     ''' </summary>
     Public Sub WriteToFile(ByVal psFile As String, ByVal pEncoding As System.Text.Encoding, ByVal psTable As String, ByVal pbAppend As Boolean, ByVal pbFieldNames As Boolean, ByVal psSep As String)
         Using lWtr As New System.IO.StreamWriter(psFile, pbAppend, pEncoding)
@@ -63,7 +64,7 @@ Public Class FitsRS
     Private Shared Function FileValue(ByVal pValue As Object) As String
         If pValue Is Nothing Then Return ""
         If TypeOf pValue Is Date Then Return "#" & FormatFS(pValue, "yyyy-MM-dd HH:mm:ss") & "#"
-        If TypeOf pValue Is String Then Return "#" & pValue & "#"
+        If TypeOf pValue Is String Then Return "#" & Replace(pValue, "#", "##") & "#"
         Return Convert.ToString(pValue, System.Globalization.CultureInfo.InvariantCulture)
     End Function
 End Class

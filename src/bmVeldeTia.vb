@@ -182,7 +182,6 @@ ErrorHandler:
             If lRS.EOF = False Then
                 lCheck = New OCHECK(lRS)
                 If lCheck.OPDate = "" Then lCheck.OPDate = FormatFS(Now(), "yyyy-MM-dd")
-                lCheck.OPDate = ""
                 Call lCheck.AddNew(goFC_Store)
             End If
             lRS.Close()
@@ -195,7 +194,6 @@ ErrorHandler:
             Do While lRS.EOF = False
                 lOrderH = New ORDERH(lRS)
                 If lOrderH.OPDate = "" Then lOrderH.OPDate = FormatFS(Now(), "yyyy-MM-dd")
-                lOrderH.OPDate = ""
                 Call lOrderH.AddNew(goFC_Store)
                 lRS.MoveNext()
             Loop
@@ -208,7 +206,6 @@ ErrorHandler:
             Do While lRS.EOF = False
                 lOrderI = New ORDERI(lRS)
                 If lOrderI.OPDate = "" Then lOrderI.OPDate = FormatFS(Now(), "yyyy-MM-dd")
-                lOrderI.OPDate = ""
                 Call lOrderI.AddNew(goFC_Store)
                 lRS.MoveNext()
             Loop
@@ -221,14 +218,13 @@ ErrorHandler:
             Do While lRS.EOF = False
                 lInvoice = New INVOICE(lRS)
                 If lInvoice.OPDate = "" Then lInvoice.OPDate = FormatFS(Now(), "yyyy-MM-dd")
-                lInvoice.OPDate = ""
                 Call lInvoice.AddNew(goFC_Store)
                 If llHasInvE = True Then
                     goFC.SQL = "select * from  inve where invno = " & QuotStr(lInvoice.InvNo, False)
                     lRSE = goFC.Execute("", 0)
                     Do While lRSE.EOF = False
                         lInvE = New InvE(lRSE)
-                        If lInvoice.OPDate = "" Then lInvoice.OPDate = FormatFS(Now(), "yyyy-MM-dd")
+                        If lInvE.OPDate = "" Then lInvE.OPDate = FormatFS(Now(), "yyyy-MM-dd")
                         Call lInvE.AddNew(goFC_Store)
                         lRSE.MoveNext()
                     Loop
@@ -376,11 +372,11 @@ ErrorHandler:
             GoTo ReturnHandler
         End If
         Call WriteLog("資料下載成功")
-        putIni("DownLoadTime", FormatFS(Now(), "yyyy-MM-dd HH:mm:ss"))
         lsTempFile = App.Path & "\DALBEZOMenu.temp"
         lsBackUp = "DALBEZOMenu.txt"
-        If FileExists(lsBackUp) = True Then System.IO.File.Delete(App.Path & "\" & lsBackUp)
+        If FileExists(App.Path & "\" & lsBackUp) = True Then System.IO.File.Delete(App.Path & "\" & lsBackUp)
         My.Computer.FileSystem.RenameFile(lsTempFile, lsBackUp)
+        putIni("DownLoadTime", FormatFS(Now(), "yyyy-MM-dd HH:mm:ss"))
         Call WriteLog(lsBackUp)
 ReturnHandler:
         On Error Resume Next
@@ -408,11 +404,11 @@ ErrorHandler:
             Call WriteLog("")
             GoTo ReturnHandler
         End If
-        If FileExists(lsLoadFile) = True Then System.IO.File.Delete(App.Path & "\" & lsLoadFile)
+        If FileExists(App.Path & "\" & lsLoadFile) = True Then System.IO.File.Delete(App.Path & "\" & lsLoadFile)
         My.Computer.FileSystem.RenameFile(lsImportFile, lsLoadFile)
 
         Dim lRdr As System.IO.StreamReader
-        lRdr = New System.IO.StreamReader(lsLoadFile, System.Text.Encoding.Default)
+        lRdr = New System.IO.StreamReader(App.Path & "\" & lsLoadFile, System.Text.Encoding.Default)
         Dim lsData As String
         Dim laData() As String
         Dim liElements As Integer
@@ -422,11 +418,14 @@ ErrorHandler:
         Dim lsFields As String
         Dim linDx As Integer
         Dim lsValues As String
+        Dim laValues() As Object
         Dim lsSql As String
         lsSql = ""
         lsTableName = ""
         lsFields = ""
         lsValues = ""
+        ' The old menu stays until the whole file is in.
+        goFC.Execute("BEGIN TRANSACTION", 0)
         Do While lRdr.EndOfStream = False
             lsData = lRdr.ReadLine
             lLineNo = lLineNo + 1
@@ -451,16 +450,19 @@ ErrorHandler:
                 lsData = lRdr.ReadLine
                 lLineNo = lLineNo + 1
             End If
-            laData = Split(lsData, ",")
+            ' Splits at the commas outside #...#; a # inside a value is written ##.
+            laData = System.Text.RegularExpressions.Regex.Split(lsData, ",(?=(?:[^#]*#[^#]*#)*[^#]*$)")
+            ReDim laValues(UBound(laData))
             For lInx = 0 To UBound(laData)
-                If Len(laData(lInx)) < 1 Then laData(lInx) = "NULL"
+                If Len(laData(lInx)) < 1 Then laData(lInx) = Nothing
                 If LeftFS(laData(lInx), 1) = "#" Then
-                    laData(lInx) = Replace(laData(lInx), "#", "'")
+                    laData(lInx) = Replace(Mid(laData(lInx), 2, Len(laData(lInx)) - 2), "##", "#")
                 End If
+                laValues(lInx) = laData(lInx)
                 If lInx = 0 Then
-                    lsValues = laData(lInx)
+                    lsValues = "@p0"
                 Else
-                    lsValues = lsValues & "," & laData(lInx)
+                    lsValues = lsValues & ",@p" & lInx
                 End If
             Next
 
@@ -468,15 +470,21 @@ ErrorHandler:
             lsSql = "INSERT INTO " & lsTableName
             lsSql = lsSql & " ( " & lsFields & " ) "
             lsSql = lsSql & " Values ( " & lsValues & " ) "
-            goFC.Execute(lsSql, 0)
+            goFC.Execute(lsSql, 0, laValues)
 
         Loop
+        goFC.Execute("COMMIT TRANSACTION", 0)
         Call WriteLog("LoadMenuOK")
 
         LoadDALBEZOMenu = True
 ReturnHandler:
         On Error Resume Next
         lRdr.Close()
+        ' A load that failed once the file was open leaves the menu as it was and the file for the next start.
+        If LoadDALBEZOMenu = False And lRdr IsNot Nothing Then
+            goFC.Execute("ROLLBACK TRANSACTION", 0)
+            My.Computer.FileSystem.RenameFile(App.Path & "\" & lsLoadFile, "DALBEZOMenu.txt")
+        End If
         Exit Function
 ErrorHandler:
         ErrorSave("LoadDALBEZOMenu")

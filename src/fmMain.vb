@@ -22,9 +22,9 @@ Public Class fmMain
         cmdReImport.Visible = False
 
         sDir1 = getIni("DALBEZODir1")
-        ' A missing DALBEZODir1 folder ends the call silently, and the button stays hidden.
+        ' A missing DALBEZODir1 folder ends the call silently.
         If Not DirExists(sDir1) Then
-            Exit Sub
+            GoTo exit_
         End If
         sDate = frmDate.DatePicked
 
@@ -37,6 +37,7 @@ Public Class fmMain
         Call frmMsg.ShowMsg(sMsg, App.Title, False)
 exit_:
         On Error Resume Next
+        cmdReImport.Visible = True
         Exit Sub
 err_:
         Call ErrorProc("cmdReImport_Click")
@@ -69,11 +70,10 @@ err_:
         sEndTime = Format(Now, "HH:mm:ss")
         lblMode.Text = sEndTime
 
-        ' With CycleTime 30, the first upload runs on tick 30. The count restarts at 1, so later
-        ' uploads run every 29 ticks.
+        ' With CycleTime 30, an upload runs every 30 ticks.
         iTickCount = iTickCount + 1
         If iTickCount >= miCycleTime Then
-            iTickCount = 1
+            iTickCount = 0
 
             sMsg = "檢查資料"
             Call DisplblMsg(lblMsg, sMsg, 0)

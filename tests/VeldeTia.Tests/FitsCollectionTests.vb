@@ -12,5 +12,7 @@ Public Class FitsCollectionTests
         Assert.Equal(1, lCol(1))
         Assert.Equal(0, lCol("missing"))
         Assert.Equal(0, lCol(2))
+        lCol("A") = 5
+        Assert.Equal(5, lCol(1))
     End Sub
 End Class

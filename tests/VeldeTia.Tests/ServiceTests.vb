@@ -8,7 +8,7 @@ Public Class ServiceTests
 
     Private Shared Sub AddStoreMenu(ByVal pdFileDate As Date)
         Store.Execute("insert into menutype (typeno, typename, discount, remark, filedate) values ('01', 'Drinks', 0, 'cold', @p0), ('02', 'Snacks', 0.5, NULL, @p0)", 0, pdFileDate)
-        Store.Execute("insert into menuitem (typeno, itemno, itemname, price1, filedate) values ('01', '0101', 'Tea', 25, @p0), ('01', '0102', 'Coffee', 40.5, @p0)", 0, pdFileDate)
+        Store.Execute("insert into menuitem (typeno, itemno, itemname, price1, filedate) values ('01', '0101', 'Tea', 25, @p0), ('01', '0102', 'O''Neil, #1', 40.5, @p0)", 0, pdFileDate)
         Store.Execute("insert into menunote (typeno, listno, itemnote, filedate) values ('01', 1, 'Less ice', @p0)", 0, pdFileDate)
     End Sub
 
@@ -16,6 +16,8 @@ Public Class ServiceTests
     Public Sub StartService_MakesTheStoreReadyAndReplacesTheLocalMenu()
         AddStoreMenu(Now)
         goFC.Execute("insert into menutype (typeno, typename) values ('99', 'old')", 0)
+        ' Started from another folder, the files stay in the program's own.
+        Environment.CurrentDirectory = IO.Path.GetTempPath()
 
         DownLoadMenu()
         Assert.True(Store.TableExists("InvE"))
@@ -24,11 +26,21 @@ Public Class ServiceTests
         Assert.True(FileExists(App.Path & "\DALBEZOMenu.txt"))
 
         Assert.True(LoadDALBEZOMenu())
+        Environment.CurrentDirectory = App.Path
         Assert.False(FileExists(App.Path & "\DALBEZOMenu.txt"))
         Assert.Equal("01,02", Values(goFC, "select typeno as v from menutype order by typeno"))
         Assert.Equal("0.50", Values(goFC, "select discount as v from menutype where typeno = '02' and remark is null"))
-        Assert.Equal("Tea,Coffee", Values(goFC, "select itemname as v from menuitem order by itemno"))
+        Assert.Equal("Tea|O'Neil, #1", Values(goFC, "select string_agg(itemname, '|' order by itemno) as v from menuitem"))
         Assert.Equal("Less ice", Values(goFC, "select itemnote as v from menunote"))
+    End Sub
+
+    <Fact>
+    Public Sub StartService_KeepsTheMenuAndTheFileWhenTheLoadFails()
+        goFC.Execute("insert into menutype (typeno, typename) values ('99', 'old')", 0)
+        IO.File.WriteAllLines(App.Path & "\DALBEZOMenu.txt", {"TABLECSV,MENUTYPE", "TypeNo,Discount", "#01#,0", "#02#,#x#"})
+        Assert.False(LoadDALBEZOMenu())
+        Assert.Equal("99", Values(goFC, "select typeno as v from menutype"))
+        Assert.True(FileExists(App.Path & "\DALBEZOMenu.txt"))
     End Sub
 
     <Fact>
@@ -60,6 +72,8 @@ Public Class ServiceTests
         Assert.Equal("IA1,IA2", Values(Store, "select invno as v from invoice order by invno"))
         Assert.Equal("IA1,IA2", Values(Store, "select invno as v from inve order by invno"))
         Assert.Equal("1,2", Values(Store, "select rno as v from inve order by rno"))
+        ' Each row keeps its business date; one that has none gets today's.
+        Assert.Equal(FormatFS(Today, "yyyy-MM-dd"), Values(Store, "select distinct to_char(opdate, 'yyyy-mm-dd') as v from (select opdate from ocheck union all select opdate from orderh union all select opdate from orderi union all select opdate from invoice) d"))
     End Sub
 
     <Fact>

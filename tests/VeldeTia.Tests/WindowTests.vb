@@ -61,6 +61,26 @@ Public Class WindowTests
     End Sub
 
     <Fact>
+    Public Sub ReUpload_PicksADateSaysUploadedAndOffersTheButtonAgain()
+        Create_Store_InvE(Store)
+        AddCheck("G1", Today, Now)
+        Dim lDate As frmDate = Global.VeldeTia.My.MyProject.Forms.frmDate
+        Using lForm As New fmMain, lTimer As New Timer With {.Interval = 200, .Enabled = True}
+            AddHandler lTimer.Tick, Sub() If lDate.Visible Then lDate.DialogResult = DialogResult.OK
+            lForm.Show()
+            lForm.cmdReImport.PerformClick()
+            Assert.Equal(FormatFS(Today, "yyyy-MM-dd") & "已上傳", Global.VeldeTia.My.MyProject.Forms.frmMsg.lblMsg.Text)
+            Assert.Equal("G1", Values(Store, "select checkno as v from ocheck"))
+            Assert.True(lForm.cmdReImport.Visible)
+
+            putIni("DALBEZODir1", "/missing")
+            lForm.cmdReImport.PerformClick()
+            Assert.True(lForm.cmdReImport.Visible)
+            Global.VeldeTia.My.MyProject.Forms.frmMsg.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ViewLog_OpensTheLogWithTheViewer()
         Dim lsDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "veldetia-viewer")
         Dim lsPath As String = Environment.GetEnvironmentVariable("PATH")

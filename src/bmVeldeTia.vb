@@ -418,7 +418,6 @@ ErrorHandler:
         Dim lsFields As String
         Dim linDx As Integer
         Dim lsValues As String
-        Dim laValues() As Object
         Dim lsSql As String
         lsSql = ""
         lsTableName = ""
@@ -452,13 +451,11 @@ ErrorHandler:
             End If
             ' Splits at the commas outside #...#; a # inside a value is written ##.
             laData = System.Text.RegularExpressions.Regex.Split(lsData, ",(?=(?:[^#]*#[^#]*#)*[^#]*$)")
-            ReDim laValues(UBound(laData))
             For lInx = 0 To UBound(laData)
                 If Len(laData(lInx)) < 1 Then laData(lInx) = Nothing
                 If LeftFS(laData(lInx), 1) = "#" Then
                     laData(lInx) = Replace(Mid(laData(lInx), 2, Len(laData(lInx)) - 2), "##", "#")
                 End If
-                laValues(lInx) = laData(lInx)
                 If lInx = 0 Then
                     lsValues = "@p0"
                 Else
@@ -470,7 +467,7 @@ ErrorHandler:
             lsSql = "INSERT INTO " & lsTableName
             lsSql = lsSql & " ( " & lsFields & " ) "
             lsSql = lsSql & " Values ( " & lsValues & " ) "
-            goFC.Execute(lsSql, 0, laValues)
+            goFC.Execute(lsSql, 0, laData)
 
         Loop
         goFC.Execute("COMMIT TRANSACTION", 0)

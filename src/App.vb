@@ -40,10 +40,9 @@ Friend Class App
 
     Public Shared ReadOnly Property PrevInstance() As Boolean
         Get
-            Dim mName As String = EXEName
             ' The list includes this running process, so more than one match means another copy
             ' with the same process name is running.
-            If Process.GetProcessesByName(mName).Length > 1 Then
+            If Process.GetProcessesByName(EXEName).Length > 1 Then
                 PrevInstance = True
             Else
                 PrevInstance = False

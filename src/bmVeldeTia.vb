@@ -411,12 +411,10 @@ ErrorHandler:
         lRdr = New System.IO.StreamReader(App.Path & "\" & lsLoadFile, System.Text.Encoding.Default)
         Dim lsData As String
         Dim laData() As String
-        Dim liElements As Integer
         Dim lInx As Integer
         Dim lLineNo As Integer = 0
         Dim lsTableName As String
         Dim lsFields As String
-        Dim linDx As Integer
         Dim lsValues As String
         Dim lsSql As String
         lsSql = ""
@@ -430,7 +428,6 @@ ErrorHandler:
             lLineNo = lLineNo + 1
             If LeftFS(lsData, 8) = "TABLECSV" Then
                 lsTableName = Mid(lsData, 10)
-                linDx = 0
                 goFC.SQL = "Delete from " & lsTableName
                 goFC.Execute("", 0)
                 lsData = lRdr.ReadLine
@@ -463,7 +460,6 @@ ErrorHandler:
                 End If
             Next
 
-            linDx = linDx + 1
             lsSql = "INSERT INTO " & lsTableName
             lsSql = lsSql & " ( " & lsFields & " ) "
             lsSql = lsSql & " Values ( " & lsValues & " ) "

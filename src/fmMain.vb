@@ -120,7 +120,7 @@ err_:
         On Error GoTo err_
 
         Dim tpToolTip As New ToolTip
-        Dim fsDD As System.IO.FileInfo
+        Dim fiExec As System.IO.FileInfo
         tpToolTip.SetToolTip(lblProgID, App.UpdateDate)
         Cursor = Cursors.WaitCursor
 
@@ -133,9 +133,8 @@ err_:
         fgList.ColWidth(1) = 120
         fgList.ColWidth(2) = 420
 
-        Dim sExecPath, sExecFile, sExecName, sArgs As String
+        Dim sExecPath, sExecFile, sExecName As String
         Dim sLastWriteTime As Object
-        sArgs = _T("啟動參數", "")
 
         Dim sMsg As String
         Dim iphostentry As System.Net.IPHostEntry
@@ -151,8 +150,8 @@ err_:
         sExecFile = Reflection.Assembly.GetExecutingAssembly.Location
         sExecName = IO.Path.GetFileName(sExecFile)
 
-        fsDD = My.Computer.FileSystem.GetFileInfo(sExecPath & "\" & sExecName)
-        sLastWriteTime = fsDD.LastWriteTime
+        fiExec = My.Computer.FileSystem.GetFileInfo(sExecPath & "\" & sExecName)
+        sLastWriteTime = fiExec.LastWriteTime
         Call writeFG(_T("執行路徑", ""), sExecPath & "\" & sExecName)
         Call writeFG(_T("程式日期", ""), sLastWriteTime)
 

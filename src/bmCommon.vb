@@ -128,7 +128,7 @@ Public gLOGFile As String
     End Sub
 
     ' Opens a file with the system's viewer for its kind; the viewer decides how its window shows.
-    Public Sub StartDoc(ByVal psFile As String, ByVal piShowCmd As Integer)
+    Public Sub StartDoc(ByVal psFile As String, ByVal pShowCmd As AppWinStyle)
         On Error GoTo ErrorHandler
         If Environment.OSVersion.Platform = PlatformID.Unix Then
             ' Mono opens no document by itself; xdg-open is the desktop's viewer there.

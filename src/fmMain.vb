@@ -245,7 +245,7 @@ err_:
 
     Private Sub cmdViewLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdViewLog.Click
         If FileExists(gLOGFile) Then
-            Call StartDoc(gLOGFile, 1)
+            Call StartDoc(gLOGFile, AppWinStyle.NormalFocus)
         End If
     End Sub
 
